@@ -26,11 +26,14 @@ Public Class Form1
         For i As Integer = 0 To subkeyNames64.Length - 1
 
             ' Subkeys without a DisplayName are skipped.
-            If regkey64.OpenSubKey(subkeyNames64(i)).GetValue("DisplayName") Is Nothing Then
+            Dim subkey64 As RegistryKey = regkey64.OpenSubKey(subkeyNames64(i))
+            If subkey64.GetValue("DisplayName") Is Nothing Then
+                subkey64.Close()
                 Continue For
             End If
 
-            Dim fullname64 As String = regkey64.OpenSubKey(subkeyNames64(i)).GetValue("DisplayName")
+            Dim fullname64 As String = subkey64.GetValue("DisplayName")
+            subkey64.Close()
             If (fullname64.StartsWith(CheckConstName.net4) = True) Then
                 If (Coll.Contains(fullname64)) Then
                     Continue For
@@ -105,11 +108,14 @@ Public Class Form1
         Dim subkeyNames() As String = regkey.GetSubKeyNames()
         For i As Integer = 0 To subkeyNames.Length - 1
 
-            If regkey.OpenSubKey(subkeyNames(i)).GetValue("DisplayName") Is Nothing Then
+            Dim subkey As RegistryKey = regkey.OpenSubKey(subkeyNames(i))
+            If subkey.GetValue("DisplayName") Is Nothing Then
+                subkey.Close()
                 Continue For
             End If
 
-            Dim fullname As String = regkey.OpenSubKey(subkeyNames(i)).GetValue("DisplayName")
+            Dim fullname As String = subkey.GetValue("DisplayName")
+            subkey.Close()
             If (fullname.StartsWith(CheckConstName.net4) = True) Then
                 If (Coll.Contains(fullname)) Then
                     Continue For
